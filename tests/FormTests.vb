@@ -1,15 +1,75 @@
-Public Class FormTests
+Imports System.Net
+Imports System.Reflection
+
+' Starts the search API stand-in and points the proxy setting at it.
+Public Class StandIns
     Implements IDisposable
 
-    Private ReadOnly _form As New Form1
+    Public ReadOnly Folder As String = AppDomain.CurrentDomain.BaseDirectory
+    Private ReadOnly _server As Process
 
     Public Sub New()
+        Dim port As Integer = FreePort()
+        _server = Process.Start(IO.Path.Combine(Folder, "RadioBrowser.exe"), port.ToString())
+        Environment.SetEnvironmentVariable("http_proxy", "http://127.0.0.1:" & port)
+        For tries As Integer = 1 To 100
+            Try
+                Using client As New Sockets.TcpClient("127.0.0.1", port)
+                End Using
+                Exit For
+            Catch ex As Sockets.SocketException
+                Threading.Thread.Sleep(100)
+            End Try
+        Next
+    End Sub
+
+    Public Shared Function FreePort() As Integer
+        Dim listener As New Sockets.TcpListener(IPAddress.Loopback, 0)
+        listener.Start()
+        FreePort = CType(listener.LocalEndpoint, IPEndPoint).Port
+        listener.Stop()
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        _server.Kill()
+    End Sub
+End Class
+
+Public Class FormTests
+    Implements IClassFixture(Of StandIns), IDisposable
+
+    Private ReadOnly _standIns As StandIns
+    Private ReadOnly _form As New Form1
+
+    Public Sub New(ByVal standIns As StandIns)
+        _standIns = standIns
         _form.Show()
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
         _form.Dispose()
     End Sub
+
+    ' Runs the action and closes the message box it shows; returns that box's text, or Nothing.
+    Private Function CloseMessageBox(ByVal action As Action) As String
+        Dim shown As String = Nothing
+        Using timer As New Timer With {.Interval = 100}
+            AddHandler timer.Tick, Sub()
+                                       For Each box As Form In Application.OpenForms.Cast(Of Form).Where(Function(f) f IsNot _form).ToList()
+                                           shown = CStr(box.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(box))
+                                           box.Close()
+                                       Next
+                                   End Sub
+            timer.Start()
+            action()
+        End Using
+        Return shown
+    End Function
+
+    Private Function Search(ByVal name As String) As String
+        _form.txtBusca.Text = name
+        Return CloseMessageBox(AddressOf _form.btnBuscar.PerformClick)
+    End Function
 
     <Fact>
     Public Sub StartShowsTitleStatusAndColumns()
@@ -25,6 +85,42 @@ Public Class FormTests
         Assert.False(_form.AxWindowsMediaPlayer1.Playing)
         Assert.Equal("", _form.AxWindowsMediaPlayer1.URL)
         Assert.Equal("Parado", _form.lblStatus.Text)
+    End Sub
+
+    <Fact>
+    Public Sub SearchListsWorkingMp3StationsMostClickedFirst()
+        Assert.Null(Search("radio"))
+        Dim rows = _form.lstEstacoes.Items.Cast(Of ListViewItem)
+        Assert.Equal({"Radio Record", "Jazz Radio Paris", "Rock Radio One", "Radio No Stream"}, rows.Select(Function(r) r.Text))
+        Assert.Equal({"Radio Record", "Russia", "dance,electronic", "320"}, rows(0).SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(s) s.Text))
+        Assert.Equal({"http://record.example/rr_320", "http://jazz.example/live.mp3", "http://rock.example/stream.mp3", ""}, rows.Select(Function(r) r.Tag))
+        Assert.Equal("4 станций найдено", _form.lblStatus.Text)
+    End Sub
+
+    <Fact>
+    Public Sub SearchThatMatchesNothingSaysSoAndEnablesTheButton()
+        Assert.Null(Search("zzz"))
+        Assert.Equal("Станции не найдены", _form.lblStatus.Text)
+        Assert.True(_form.btnBuscar.Enabled)
+    End Sub
+
+    <Fact>
+    Public Sub SearchWithTheApiUnreachableReportsTheErrorAndEnablesTheButton()
+        Dim proxy As IWebProxy = WebRequest.DefaultWebProxy
+        WebRequest.DefaultWebProxy = New WebProxy("127.0.0.1", StandIns.FreePort())
+        Try
+            Assert.StartsWith("Ошибка поиска: ", Search("radio"))
+        Finally
+            WebRequest.DefaultWebProxy = proxy
+        End Try
+        Assert.Equal("Ошибка поиска", _form.lblStatus.Text)
+        Assert.True(_form.btnBuscar.Enabled)
+    End Sub
+
+    <Fact>
+    Public Sub SearchWithAnEmptyFieldAsksForANameAndSendsNothing()
+        Assert.Equal("Введите название станции!", Search("  "))
+        Assert.Equal("Готов", _form.lblStatus.Text)
     End Sub
 
 End Class
