@@ -1,7 +1,8 @@
 Imports System.Net
 Imports System.Reflection
 
-' Starts the search API stand-in and points the proxy setting at it.
+' Starts the search API stand-in, points the proxy setting at it, and installs the VLC stand-in as
+' VLC installs itself, in a Mono registry of the tests' own.
 Public Class StandIns
     Implements IDisposable
 
@@ -12,6 +13,9 @@ Public Class StandIns
         Dim port As Integer = FreePort()
         _server = Process.Start(IO.Path.Combine(Folder, "RadioBrowser.exe"), port.ToString())
         Environment.SetEnvironmentVariable("http_proxy", "http://127.0.0.1:" & port)
+        Environment.SetEnvironmentVariable("MONO_REGISTRY_PATH", IO.Path.Combine(Folder, "registry"))
+        ' FindVLC adds "\vlc.exe" to InstallDir: the trailing "/" keeps that a file in this folder.
+        Microsoft.Win32.Registry.LocalMachine.CreateSubKey("SOFTWARE\VideoLAN\VLC").SetValue("InstallDir", Folder & "/")
         For tries As Integer = 1 To 100
             Try
                 Using client As New Sockets.TcpClient("127.0.0.1", port)
@@ -71,6 +75,16 @@ Public Class FormTests
         Return CloseMessageBox(AddressOf _form.btnBuscar.PerformClick)
     End Function
 
+    Private Function DoubleClick(ByVal row As Integer) As String
+        _form.lstEstacoes.Items(row).Selected = True
+        Return CloseMessageBox(Sub() GetType(Control).GetMethod("OnDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(_form.lstEstacoes, {EventArgs.Empty}))
+    End Function
+
+    Private Function Received() As String()
+        Dim file As String = IO.Path.Combine(_standIns.Folder, "received.txt")
+        Return If(IO.File.Exists(file), IO.File.ReadAllLines(file), New String() {})
+    End Function
+
     <Fact>
     Public Sub StartShowsTitleStatusAndColumns()
         Assert.Equal("Radios.ru", _form.Text)
@@ -123,4 +137,26 @@ Public Class FormTests
         Assert.Equal("Готов", _form.lblStatus.Text)
     End Sub
 
+    <Fact>
+    Public Sub DoubleClickStartsVlcOnTheStationsStream()
+        Search("radio")
+        Dim before As Integer = Received().Length
+        Assert.Null(DoubleClick(0))
+        Assert.Equal("Играет в VLC: Radio Record", _form.lblStatus.Text)
+        For tries As Integer = 1 To 100
+            If Received().Length > before Then Exit For
+            Threading.Thread.Sleep(100)
+        Next
+        Assert.Equal("http://record.example/rr_320", Received().Last())
+    End Sub
+
+    <Fact>
+    Public Sub DoubleClickOnAStationWithoutAStreamStartsNothing()
+        Search("radio")
+        Dim before As Integer = Received().Length
+        Assert.Equal("У этой станции нет ссылки для потокового вещания.", DoubleClick(3))
+        Threading.Thread.Sleep(1000)
+        Assert.Equal(before, Received().Length)
+        Assert.Equal("4 станций найдено", _form.lblStatus.Text)
+    End Sub
 End Class
