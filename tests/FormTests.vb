@@ -16,14 +16,24 @@ Public Class StandIns
         Environment.SetEnvironmentVariable("MONO_REGISTRY_PATH", IO.Path.Combine(Folder, "registry"))
         ' FindVLC adds "\vlc.exe" to InstallDir: the trailing "/" keeps that a file in this folder.
         Microsoft.Win32.Registry.LocalMachine.CreateSubKey("SOFTWARE\VideoLAN\VLC").SetValue("InstallDir", Folder & "/")
+        WaitFor(Function() Accepts(port))
+    End Sub
+
+    Private Shared Function Accepts(ByVal port As Integer) As Boolean
+        Try
+            Using client As New Sockets.TcpClient("127.0.0.1", port)
+            End Using
+            Return True
+        Catch ex As Sockets.SocketException
+            Return False
+        End Try
+    End Function
+
+    ' Waits up to ten seconds for the condition.
+    Public Shared Sub WaitFor(ByVal condition As Func(Of Boolean))
         For tries As Integer = 1 To 100
-            Try
-                Using client As New Sockets.TcpClient("127.0.0.1", port)
-                End Using
-                Exit For
-            Catch ex As Sockets.SocketException
-                Threading.Thread.Sleep(100)
-            End Try
+            If condition() Then Exit For
+            Threading.Thread.Sleep(100)
         Next
     End Sub
 
@@ -143,10 +153,7 @@ Public Class FormTests
         Dim before As Integer = Received().Length
         Assert.Null(DoubleClick(0))
         Assert.Equal("Играет в VLC: Radio Record", _form.lblStatus.Text)
-        For tries As Integer = 1 To 100
-            If Received().Length > before Then Exit For
-            Threading.Thread.Sleep(100)
-        Next
+        StandIns.WaitFor(Function() Received().Length > before)
         Assert.Equal("http://record.example/rr_320", Received().Last())
     End Sub
 
