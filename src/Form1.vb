@@ -42,12 +42,13 @@ Public Class Form1
             req.UserAgent = "Radiostar/1.0"
             req.Timeout = 15000
 
-            Dim resp As System.Net.HttpWebResponse = DirectCast(req.GetResponse(), System.Net.HttpWebResponse)
-            Dim st As System.IO.Stream = resp.GetResponseStream()
-            Dim read As New System.IO.StreamReader(st)
-            Dim xml As String = read.ReadToEnd()
-            read.Close()
-            resp.Close()
+            Dim xml As String
+            Using resp As System.Net.HttpWebResponse = DirectCast(req.GetResponse(), System.Net.HttpWebResponse)
+                Dim st As System.IO.Stream = resp.GetResponseStream()
+                Using read As New System.IO.StreamReader(st)
+                    xml = read.ReadToEnd()
+                End Using
+            End Using
 
             ' Decodificando XML
             Dim doc As New System.Xml.XmlDocument
@@ -143,6 +144,7 @@ Public Class Form1
             Dim reg As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE\VideoLAN\VLC")
             If reg IsNot Nothing Then
                 Dim p As Object = reg.GetValue("InstallDir")
+                reg.Close()
                 If p IsNot Nothing Then
                     Dim path As String = p.ToString() & "\vlc.exe"
                     If System.IO.File.Exists(path) Then Return path
@@ -152,6 +154,7 @@ Public Class Form1
             reg = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE\WOW6432Node\VideoLAN\VLC")
             If reg IsNot Nothing Then
                 Dim p As Object = reg.GetValue("InstallDir")
+                reg.Close()
                 If p IsNot Nothing Then
                     Dim path As String = p.ToString() & "\vlc.exe"
                     If System.IO.File.Exists(path) Then Return path
