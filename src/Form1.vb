@@ -116,7 +116,8 @@ Public Class Form1
             url = CStr(lstEstacoes.SelectedItems(0).Tag)
         End If
 
-        If url = "" Then
+        ' Only an http or https link is played, so VLC never reads the link as its options.
+        If Not (url.StartsWith("http://", StringComparison.OrdinalIgnoreCase) OrElse url.StartsWith("https://", StringComparison.OrdinalIgnoreCase)) Then
             MessageBox.Show("У этой станции нет ссылки для потокового вещания.")
             Return
         End If
@@ -125,9 +126,10 @@ Public Class Form1
         Try
             Dim vlcPath As String = FindVLC()
             If vlcPath <> "" AndAlso System.IO.File.Exists(vlcPath) Then
-                ' The URL is wrapped in quotes and embedded quotes become %22, so VLC always
-                ' receives it as one argument even when it contains spaces or quotes.
-                System.Diagnostics.Process.Start(vlcPath, """" & url.Replace("""", "%22") & """")
+                ' The URL is wrapped in quotes, embedded quotes become %22 and trailing backslashes
+                ' are doubled, so VLC always receives it unchanged as one argument even when it
+                ' contains spaces or quotes or ends in a backslash.
+                System.Diagnostics.Process.Start(vlcPath, """" & System.Text.RegularExpressions.Regex.Replace(url.Replace("""", "%22"), "\\+$", "$0$0") & """")
                 lblStatus.Text = "Играет в VLC: " & lstEstacoes.SelectedItems(0).Text
             Else
                 MessageBox.Show("VLC Media Player не найден на этом компьютере.")

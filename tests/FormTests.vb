@@ -90,6 +90,14 @@ Public Class FormTests
         Return CloseMessageBox(Sub() GetType(Control).GetMethod("OnDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(_form.lstEstacoes, {EventArgs.Empty}))
     End Function
 
+    ' Double-clicks the row and returns the address that VLC was started with.
+    Private Function Play(ByVal row As Integer) As String
+        Dim before As Integer = Received().Length
+        Assert.Null(DoubleClick(row))
+        StandIns.WaitFor(Function() Received().Length > before)
+        Return Received().Last()
+    End Function
+
     Private Function Received() As String()
         Dim file As String = IO.Path.Combine(_standIns.Folder, "received.txt")
         Return If(IO.File.Exists(file), IO.File.ReadAllLines(file), New String() {})
@@ -150,11 +158,11 @@ Public Class FormTests
     <Fact>
     Public Sub DoubleClickStartsVlcOnTheStationsStream()
         Search("radio")
-        Dim before As Integer = Received().Length
-        Assert.Null(DoubleClick(0))
+        Assert.Equal("http://record.example/rr_320", Play(0))
         Assert.Equal("Играет в VLC: Radio Record", _form.lblStatus.Text)
-        StandIns.WaitFor(Function() Received().Length > before)
-        Assert.Equal("http://record.example/rr_320", Received().Last())
+        ' A link that ends in a backslash reaches VLC unchanged.
+        Search("slash")
+        Assert.Equal("http://slash.example/live\", Play(0))
     End Sub
 
     <Fact>
@@ -162,8 +170,11 @@ Public Class FormTests
         Search("radio")
         Dim before As Integer = Received().Length
         Assert.Equal("У этой станции нет ссылки для потокового вещания.", DoubleClick(3))
+        ' Nor does a link that is no http or https link but a VLC option.
+        Search("option")
+        Assert.Equal("У этой станции нет ссылки для потокового вещания.", DoubleClick(0))
         Threading.Thread.Sleep(1000)
         Assert.Equal(before, Received().Length)
-        Assert.Equal("4 станций найдено", _form.lblStatus.Text)
+        Assert.Equal("1 станций найдено", _form.lblStatus.Text)
     End Sub
 End Class
