@@ -1,5 +1,8 @@
 Public Class Form1
 
+    ' The VLC started by a double-click, which Останавливаться ends.
+    Private vlc As System.Diagnostics.Process
+
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Me.Text = "Radios.ru"
         lblStatus.Text = "Готов"
@@ -129,7 +132,7 @@ Public Class Form1
                 ' The URL is wrapped in quotes, embedded quotes become %22 and trailing backslashes
                 ' are doubled, so VLC always receives it unchanged as one argument even when it
                 ' contains spaces or quotes or ends in a backslash.
-                System.Diagnostics.Process.Start(vlcPath, """" & System.Text.RegularExpressions.Regex.Replace(url.Replace("""", "%22"), "\\+$", "$0$0") & """")
+                vlc = System.Diagnostics.Process.Start(vlcPath, """" & System.Text.RegularExpressions.Regex.Replace(url.Replace("""", "%22"), "\\+$", "$0$0") & """")
                 lblStatus.Text = "Играет в VLC: " & lstEstacoes.SelectedItems(0).Text
             Else
                 MessageBox.Show("VLC Media Player не найден на этом компьютере.")
@@ -175,6 +178,7 @@ Public Class Form1
 
     Private Sub btnParar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnParar.Click
         Try
+            If vlc IsNot Nothing AndAlso Not vlc.HasExited Then vlc.Kill()
             AxWindowsMediaPlayer1.Ctlcontrols.stop()
             AxWindowsMediaPlayer1.URL = ""
             lblStatus.Text = "Parado"

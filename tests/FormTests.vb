@@ -60,7 +60,9 @@ Public Class FormTests
         _form.Show()
     End Sub
 
+    ' Stop ends the VLC stand-in that a test left playing.
     Public Sub Dispose() Implements IDisposable.Dispose
+        _form.btnParar.PerformClick()
         _form.Dispose()
     End Sub
 
@@ -111,9 +113,13 @@ Public Class FormTests
     End Sub
 
     <Fact>
-    Public Sub StopStopsThePlayerAndEmptiesItsUrl()
+    Public Sub StopEndsVlcStopsThePlayerAndEmptiesItsUrl()
+        Search("radio")
+        Play(0)
+        Dim vlc As Process = CType(GetType(Form1).GetField("vlc", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(_form), Process)
         _form.AxWindowsMediaPlayer1.URL = "http://rock.example/stream.mp3"
         _form.btnParar.PerformClick()
+        Assert.True(vlc.WaitForExit(10000))
         Assert.False(_form.AxWindowsMediaPlayer1.Playing)
         Assert.Equal("", _form.AxWindowsMediaPlayer1.URL)
         Assert.Equal("Parado", _form.lblStatus.Text)
@@ -160,6 +166,7 @@ Public Class FormTests
         Search("radio")
         Assert.Equal("http://record.example/rr_320", Play(0))
         Assert.Equal("Играет в VLC: Radio Record", _form.lblStatus.Text)
+        _form.btnParar.PerformClick()
         ' A link that ends in a backslash reaches VLC unchanged.
         Search("slash")
         Assert.Equal("http://slash.example/live\", Play(0))
