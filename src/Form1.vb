@@ -46,9 +46,8 @@ Public Class Form1
             req.Timeout = 15000
 
             Dim xml As String
-            Using resp As System.Net.HttpWebResponse = DirectCast(req.GetResponse(), System.Net.HttpWebResponse)
-                Dim st As System.IO.Stream = resp.GetResponseStream()
-                Using read As New System.IO.StreamReader(st)
+            Using resp As System.Net.WebResponse = req.GetResponse()
+                Using read As New System.IO.StreamReader(resp.GetResponseStream())
                     xml = read.ReadToEnd()
                 End Using
             End Using
@@ -165,7 +164,7 @@ Public Class Form1
                     If System.IO.File.Exists(path) Then Return path
                 End If
             End If
-            'Searching diretórios padrão
+            'Buscando diretórios padrão
             Dim paths As String() = New String() {"C:\Program Files\VideoLAN\VLC\vlc.exe", "C:\Program Files (x86)\VideoLAN\VLC\vlc.exe", "C:\Program Files\VLC\vlc.exe", "C:\Program Files (x86)\VLC\vlc.exe"}
             For Each p As String In paths
                 If System.IO.File.Exists(p) Then Return p
