@@ -11,10 +11,10 @@ Partial Class Form1
         MyBase.Dispose(disposing)
     End Sub
 
-    'Required by the Windows Form Designer 建立designer
+    'Required by the Windows Form Designer
     Private components As System.ComponentModel.IContainer
 
-    'NOTE: 以下过程是 Windows Form Designer 所必需的
+    'NOTE: The following procedure is required by the Windows Form Designer
     'It can be modified using the Windows Form Designer.  
     'Do not modify it using the code editor.
     <System.Diagnostics.DebuggerStepThrough()> _
